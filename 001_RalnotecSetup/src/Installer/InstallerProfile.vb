@@ -163,7 +163,7 @@ Public Class InstallerProfile
             ' File names are appended directly, so the path must end with a separator.
             SetupHelper.UninstallerProfile.SaveAsXml(xUnloadPath & "uninstall.iss")
             File.Copy(Reflection.Assembly.GetExecutingAssembly.Location, xUnloadPath & "Uninstall.exe", True)
-            File.Copy(SetupHelper.GetStartupPath & "Ionic.Zip.Reduced.dll", xUnloadPath & "Ionic.Zip.Reduced.dll", True)
+            File.Copy(SetupHelper.GetStartupPath & "DotNetZip.dll", xUnloadPath & "DotNetZip.dll", True)
             File.Copy(SetupHelper.GetStartupPath & "Interop.Shell32.dll", xUnloadPath & "Interop.Shell32.dll", True)
             File.Copy(SetupHelper.GetStartupPath & "Interop.IWshRuntimeLibrary.dll", xUnloadPath & "Interop.IWshRuntimeLibrary.dll", True)
 

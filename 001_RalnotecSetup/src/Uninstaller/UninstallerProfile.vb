@@ -90,7 +90,7 @@ Namespace Uninstaller
             ' Scheduled before any step runs, since the running Uninstall.exe and its loaded
             ' libraries cannot be deleted now.
             SetupHelper.DeleteFileOnReboot(SetupHelper.UninstallPath + "uninstall.iss", True)
-            SetupHelper.DeleteFileOnReboot(SetupHelper.UninstallPath + "Ionic.Zip.Reduced.dll", True)
+            SetupHelper.DeleteFileOnReboot(SetupHelper.UninstallPath + "DotNetZip.dll", True)
             SetupHelper.DeleteFileOnReboot(SetupHelper.UninstallPath + "Interop.Shell32.dll", True)
             SetupHelper.DeleteFileOnReboot(SetupHelper.UninstallPath + "Interop.IWshRuntimeLibrary.dll", True)
             SetupHelper.DeleteFileOnReboot(SetupHelper.UninstallPath + "Uninstall.exe", True)

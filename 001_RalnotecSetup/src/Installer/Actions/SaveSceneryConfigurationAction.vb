@@ -45,7 +45,7 @@ Namespace Installer.Actions
         ''' Execute.
         ''' </summary>
         Public Overrides Function Execute(ByVal pForm As MainForm) As Boolean
-            Dim LLoadSceneryConfigurationAction As LoadSceneryConfigurationAction = Nothing
+            Dim LLoadSceneryConfigurationAction As Uninstaller.Actions.LoadSceneryConfigurationAction = Nothing
             Dim LPath As String = SetupHelper.ReplaceVariables(Path)
 
             ' The file is saved before the uninstall action is recorded, so a failed save leaves
@@ -54,7 +54,7 @@ Namespace Installer.Actions
             ' Setting SuppressUninstallLoad records no reload step at all.
             If Not SuppressUninstallLoad Then
                 'Neues Deinstallationsprofil anlegen, welches die scenery.cfg wieder einliest:
-                LLoadSceneryConfigurationAction = New LoadSceneryConfigurationAction
+                LLoadSceneryConfigurationAction = New Uninstaller.Actions.LoadSceneryConfigurationAction
                 ' The uninstall step reads the scenery configuration back from the same expanded
                 ' path written here.
                 LLoadSceneryConfigurationAction.Path = LPath

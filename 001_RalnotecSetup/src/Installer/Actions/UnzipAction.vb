@@ -108,7 +108,7 @@ Namespace Installer.Actions
                 Dim LDeleteDirectoryAction As DeleteDirectoryAction = Nothing
                 ' This runs in Finally, so entries extracted before a failure still get uninstall
                 ' actions.
-                Dim LDeleteFileAction As DeleteFileAction = Nothing
+                Dim LDeleteFileAction As Uninstaller.Actions.DeleteFileAction = Nothing
 
                 'Es müssen zunächst alle vom Programm erstellten Verzeichnisse gelöscht werden:
                 For Each LDirectory As String In CreatedDirectories
@@ -121,7 +121,7 @@ Namespace Installer.Actions
 
                 'Dann müssen alle vom Programm erstellen Dateien wieder gelöscht werden:
                 For Each LFile As String In CreatedFiles
-                    LDeleteFileAction = New DeleteFileAction
+                    LDeleteFileAction = New Uninstaller.Actions.DeleteFileAction
                     LDeleteFileAction.FilePath = LFile
 
                     'Deinstallationsaktion in Liste einfügen

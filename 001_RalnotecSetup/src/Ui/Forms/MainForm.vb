@@ -374,7 +374,7 @@ Public Class MainForm
             If tmpRunNormalSetup Then
                 Directory.CreateDirectory(setupCopyPath & "Profiles")
                 Directory.CreateDirectory(setupCopyPath & "Doc")
-                File.Copy(SetupHelper.GetStartupPath & "Ionic.Zip.Reduced.dll", setupCopyPath & "Ionic.Zip.Reduced.dll")
+                File.Copy(SetupHelper.GetStartupPath & "DotNetZip.dll", setupCopyPath & "DotNetZip.dll")
                 File.Copy(SetupHelper.GetStartupPath & "Interop.Shell32.dll", setupCopyPath & "Interop.Shell32.dll")
                 File.Copy(SetupHelper.GetStartupPath & "Interop.IWshRuntimeLibrary.dll", setupCopyPath & "Interop.IWshRuntimeLibrary.dll")
                 File.Copy(SetupHelper.GetStartupPath & tmpExecutablePath, setupCopyPath & tmpExecutablePath)
@@ -403,7 +403,7 @@ Public Class MainForm
             End If
         ElseIf ProceedSetup AndAlso Not IsUninstallMode AndAlso UpdateCopyPath.Length > 0 Then
             Try
-                File.Copy(SetupHelper.GetStartupPath & "Ionic.Zip.Reduced.dll", UpdateCopyPath & "Ionic.Zip.Reduced.dll", True)
+                File.Copy(SetupHelper.GetStartupPath & "DotNetZip.dll", UpdateCopyPath & "DotNetZip.dll", True)
                 File.Copy(SetupHelper.GetStartupPath & "Interop.Shell32.dll", UpdateCopyPath & "Interop.Shell32.dll", True)
                 File.Copy(SetupHelper.GetStartupPath & "Interop.IWshRuntimeLibrary.dll", UpdateCopyPath & "Interop.IWshRuntimeLibrary.dll", True)
                 File.Copy(SetupHelper.GetStartupPath & tmpExecutablePath, UpdateCopyPath & tmpExecutablePath, True)
@@ -433,7 +433,7 @@ Public Class MainForm
 
             File.WriteAllText(setupCopyPath & "setup.dat", SetupHelper.GetStartupPath)
             File.Copy(SetupHelper.GetStartupPath & "uninstall.iss", setupCopyPath & "uninstall.iss")
-            File.Copy(SetupHelper.GetStartupPath & "Ionic.Zip.Reduced.dll", setupCopyPath & "Ionic.Zip.Reduced.dll")
+            File.Copy(SetupHelper.GetStartupPath & "DotNetZip.dll", setupCopyPath & "DotNetZip.dll")
             File.Copy(SetupHelper.GetStartupPath & "Interop.Shell32.dll", setupCopyPath & "Interop.Shell32.dll")
             File.Copy(SetupHelper.GetStartupPath & "Interop.IWshRuntimeLibrary.dll", setupCopyPath & "Interop.IWshRuntimeLibrary.dll")
             File.Copy(SetupHelper.GetStartupPath & "Uninstall.exe", setupCopyPath & "Uninstall.exe")
