@@ -1,9 +1,3 @@
-Imports Ralnotec.Setup.Configurations
-Imports Ralnotec.Setup.Helpers
-Imports Ralnotec.Setup.Installer
-Imports Ralnotec.Setup.Uninstaller
-Imports Ralnotec.Setup.Ui.Forms
-
 Public Class InstallerProfileTests
 
     Private Shared ReadOnly StartMenu As String = SetupHelper.GetPath(Environment.GetFolderPath(Environment.SpecialFolder.Programs)) & "RalnotecTests"

@@ -1,6 +1,3 @@
-Imports Ralnotec.Setup.Helpers
-Imports Ralnotec.Setup.Ui.Forms
-
 Public Class MainFormTests
 
     Private Shared Sub SetCommandLine(ParamArray pArgs As String())

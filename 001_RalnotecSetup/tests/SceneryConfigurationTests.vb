@@ -1,5 +1,3 @@
-Imports Ralnotec.Setup.Configurations
-
 Public Class SceneryConfigurationTests
 
     Private Shared Function LoadStandIn() As SceneryConfiguration

@@ -1,5 +1,3 @@
-Imports Ralnotec.Setup.Helpers
-
 Public Class SetupHelperTests
 
     <Fact>

@@ -1,5 +1,3 @@
-Imports Ralnotec.Setup.Helpers
-
 ''' <summary>
 ''' Files the setup reads, made the way a user's machine has them: a copy of the stand-in
 ''' simulator folder as the target path, and encoded profiles in the Profiles folder.

@@ -1,7 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
-Imports Ralnotec.Setup.Helpers
-
 ''' <summary>
 ''' The setup started as a user starts it, in a folder of its own, answered through its windows
 ''' with xdotool: the update question, the self-copy and restart, the online update and Cancel.
@@ -51,10 +47,9 @@ Public Class StartTests
 
     <Fact>
     Public Sub Start_CopiesItselfAndRestarts_OrUpdatesItself_AndCancels()
-        Dim iPort = 0
         Dim iListener As New TcpListener(IPAddress.Loopback, 0)
         iListener.Start()
-        iPort = CType(iListener.LocalEndpoint, IPEndPoint).Port
+        Dim iPort = CType(iListener.LocalEndpoint, IPEndPoint).Port
         iListener.Stop()
 
         ' No update: the setup copies exe, DLLs, Profiles and Doc into a new temp folder and
