@@ -15,6 +15,7 @@ Public Class InstallerProfileTests
         WriteProfile("TEST_install",
             "<CreateDirectory DirectoryPath=""%TargetPath%\Test Scenery"" />" &
             "<CopyFile FromFileName=""%TargetPath%\fsx.exe"" ToFileName=""%TargetPath%\Test Scenery\copy.exe"" />" &
+            "<CopyFile FromFileName=""%TargetPath%\scenery.cfg"" ToFileName=""%TargetPath%\scenery.cfg.before_addon"" SuppressUninstall=""True"" />" &
             "<Unzip ZipFileName=""%TargetPath%\pack.zip"" ToPath=""%TargetPath%\Test Scenery"" />" &
             "<RenameFile FromFileName=""%TargetPath%\terrain.cfg"" ToFileName=""%TargetPath%\terrain.old"" ThrowExceptionWhenFileNotFound=""True"" />" &
             "<DeleteFile FileName=""%TargetPath%\gone.txt"" />" &
@@ -31,7 +32,7 @@ Public Class InstallerProfileTests
         Try
             Using iForm As New MainForm, iCloser As New DialogCloser
                 Assert.True(New InstallerProfile("TEST_install").Execute(iForm))
-                Assert.Equal(13, iForm.Step3_BigProgressBar.Value)
+                Assert.Equal(14, iForm.Step3_BigProgressBar.Value)
                 Assert.Equal({"Installation Log"}, iCloser.Captions)
             End Using
 
@@ -50,6 +51,8 @@ Public Class InstallerProfileTests
             For Each iFile In {"uninstall.iss", "Uninstall.exe", "DotNetZip.dll", "Interop.Shell32.dll", "Interop.IWshRuntimeLibrary.dll"}
                 Assert.True(File.Exists(iInstall & "\" & iFile), iFile)
             Next
+
+            Assert.DoesNotContain("before_addon", SetupHelper.DecryptString(File.ReadAllText(iInstall & "\uninstall.iss")))
 
             ' Uninstall.exe runs from a temp copy that holds uninstall.iss, with the install folder
             ' as UninstallPath.
@@ -71,6 +74,7 @@ Public Class InstallerProfileTests
             Assert.Equal(3, iRestored.GetArea("Addon Scenery").Layer)
             Assert.True(File.Exists(Path.Combine(iSim, "scenery.cfg.issbackup_uninstall")))
             Assert.True(File.Exists(Path.Combine(iSim, "terrain.cfg")))
+            Assert.True(File.Exists(Path.Combine(iSim, "scenery.cfg.before_addon")))
             Assert.False(Directory.Exists(iInstall))
             Assert.False(Directory.Exists(StartMenu))
         Finally
@@ -115,11 +119,13 @@ Public Class InstallerProfileTests
             "<CreateDirectory DirectoryPath=""%TargetPath%\std"" />" &
             "<EndCondition />" &
             "<BeginCondition Variable=""Edition"" Value=""pro"" />" &
+            "<Abort />" &
             "<CreateDirectory DirectoryPath=""%TargetPath%\pro"" />" &
             "<EndCondition />" &
             "<LoadSceneryConfiguration Path=""%TargetPath%\scenery.cfg"" />" &
             "<MergeSceneryConfigurationEntries Titles=""Default Terrain;Default Scenery"" MergedTitle=""Defaults"" MergedLocal=""Scenery\%Edition%"" MergeToLowestLayerNumber=""False"" DeleteOnUninstall=""True"" />" &
             "<NormalizeSceneryConfiguration LowestLayerNumber=""1"" />" &
+            "<CreateStartMenuLinkEntry Path=""RalnotecTests\Missing.lnk"" Target=""%TargetPath%\missing.exe"" />" &
             "<SaveSceneryConfiguration Path=""%TargetPath%\scenery.cfg"" SaveSorted=""True"" SuppressUninstallLoad=""True"" />" &
             "<SuppressUninstall />")
 
@@ -127,6 +133,7 @@ Public Class InstallerProfileTests
             Using iForm As New MainForm, iCloser As New DialogCloser
                 Assert.True(New InstallerProfile("TEST_conditions").Execute(iForm))
                 Assert.Contains("Hello", iCloser.Captions)
+                Assert.Contains("Installation Log", iCloser.Captions)
             End Using
 
             Assert.Equal("std", SetupHelper.Variable("Custom_Edition"))
@@ -139,8 +146,24 @@ Public Class InstallerProfileTests
                 File.ReadAllText(Path.Combine(iSim, "scenery.cfg")))
             Assert.False(File.Exists(Path.Combine(iSim, "uninstall.iss")))
         Finally
+            SetupHelper.HadError = False
             SetupHelper.SuppressUninstall = False
             DeleteProfile("TEST_conditions")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Profile_WithAConfirmTextAfterASystemChange_IsRefused()
+        WriteProfile("TEST_confirm_late", "<CreateDirectory DirectoryPath=""x"" /><ConfirmText Text=""Licence terms"" />")
+        WriteProfile("TEST_confirm_first", "<ConfirmText Text=""Licence terms"" /><CreateDirectory DirectoryPath=""x"" />")
+
+        Try
+            Dim iError = Assert.Throws(Of Exception)(Function() New InstallerProfile("TEST_confirm_late"))
+            Assert.Equal("A confirmation action is not allowed after setup actions that perform system changes!", iError.Message)
+            Assert.Equal("TEST_confirm_first", New InstallerProfile("TEST_confirm_first").Name)
+        Finally
+            DeleteProfile("TEST_confirm_late")
+            DeleteProfile("TEST_confirm_first")
         End Try
     End Sub
 

@@ -43,6 +43,7 @@ Public Class InstallerProfile
         Dim xPath As XmlElement = Nothing
         Dim xChild As XmlElement = Nothing
         Dim xInnerChild As XmlElement = Nothing
+        Dim xSystemChange As Boolean = False
         ' With no resolver, the profile cannot pull in external DTDs or entities.
         xDoc.XmlResolver = Nothing
         xDoc.LoadXml(SetupHelper.DecryptString(File.ReadAllText(SetupHelper.GetStartupPath & "Profiles\" & pProfileName & ".iss")))
@@ -78,7 +79,7 @@ Public Class InstallerProfile
                         End If
 
                         xInnerChild = CType(xInnerNode, XmlElement)
-                        Actions.Add(InstallerAction.FromXmlElement(xInnerChild))
+                        Actions.Add(InstallerAction.FromXmlElement(xInnerChild, xSystemChange))
                     Next
             End Select
         Next
@@ -127,12 +128,12 @@ Public Class InstallerProfile
                         IsConditionActivated = False
                     End If
                 Else
-                    ' Ends the process at once, with no rollback and no uninstaller.
-                    If (TypeOf xApp Is AbortAction) Then
-                        End
-                    End If
-
                     If (IsConditionActivated = False OrElse (IsConditionActivated AndAlso SetupHelper.Variable("Custom_" & ConditionVariable) = ConditionValue)) Then
+                        ' Ends the process at once, with no rollback and no uninstaller.
+                        If (TypeOf xApp Is AbortAction) Then
+                            End
+                        End If
+
                         If (Not (xApp.Execute(pForm))) Then
                             Windows.Forms.MessageBox.Show("An error occured while executing install action #" & (Actions.IndexOf(xApp) + 1).ToString() & "! Installation will be rolled back!", "Error!", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
                             Windows.Forms.MessageBox.Show(xApp.GetCaption & vbNewLine & "No detailed exception data!")
@@ -166,13 +167,11 @@ Public Class InstallerProfile
             File.Copy(SetupHelper.GetStartupPath & "DotNetZip.dll", xUnloadPath & "DotNetZip.dll", True)
             File.Copy(SetupHelper.GetStartupPath & "Interop.Shell32.dll", xUnloadPath & "Interop.Shell32.dll", True)
             File.Copy(SetupHelper.GetStartupPath & "Interop.IWshRuntimeLibrary.dll", xUnloadPath & "Interop.IWshRuntimeLibrary.dll", True)
+        End If
 
-            ' This sits inside the SuppressUninstall check, so the error log is never shown when
-            ' uninstall is suppressed.
-            If (SetupHelper.HadError) Then
-                xUninstallErrorLogForm = New ErrorLogForm()
-                xUninstallErrorLogForm.ShowDialog()
-            End If
+        If (SetupHelper.HadError) Then
+            xUninstallErrorLogForm = New ErrorLogForm()
+            xUninstallErrorLogForm.ShowDialog()
         End If
 
         Return True

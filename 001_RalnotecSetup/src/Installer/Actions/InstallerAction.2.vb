@@ -14,10 +14,9 @@ Namespace Installer.Actions
 
         ''' <summary>
         ''' Names not listed here throw, so an unknown element stops the script from loading.
+        ''' systemChange is kept by the caller over the loading of one profile.
         ''' </summary>
-        Friend Shared Function FromXmlElement(ByVal pXmlElement As XmlElement) As InstallerAction
-            Dim systemChange As Boolean = False
-
+        Friend Shared Function FromXmlElement(ByVal pXmlElement As XmlElement, ByRef systemChange As Boolean) As InstallerAction
             Select Case (pXmlElement.Name)
                 Case "Abort" : systemChange = True : Return (New AbortAction())
                 Case "RenameFile" : systemChange = True : Return (New RenameFileAction(pXmlElement))

@@ -279,12 +279,13 @@ Namespace Installer.Actions
 			' target alone.
 			WasCopied = True
 
-			' Each copy records a delete step so that uninstall removes the installed file.
+			' Unless SuppressUninstall is set, the copy records a delete step so that uninstall
+			' removes the installed file.
 			iDeleteFileAction = New Uninstaller.Actions.DeleteFileAction
 
 			iDeleteFileAction.FilePath = iToFileName
 
-			Helpers.SetupHelper.UninstallerProfile.AddAction(iDeleteFileAction)
+			If Not m_SuppressUninstall Then Helpers.SetupHelper.UninstallerProfile.AddAction(iDeleteFileAction)
 
 			Return True
 
