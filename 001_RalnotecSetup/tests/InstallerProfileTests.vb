@@ -91,8 +91,21 @@ Public Class InstallerProfileTests
             "<CreateDirectory DirectoryPath=""%TargetPath%\Rollback"" />" &
             "<CopyFile FromFileName=""%TargetPath%\fsx.exe"" ToFileName=""%TargetPath%\Rollback\fsx.exe"" />" &
             "<RenameFile FromFileName=""%TargetPath%\terrain.cfg"" ToFileName=""%TargetPath%\terrain.old"" ThrowExceptionWhenFileNotFound=""True"" />" &
+            "<CreateDirectory DirectoryPath=""%TargetPath%\Existing"" />" &
+            "<LoadSceneryConfiguration Path=""%TargetPath%\scenery.cfg"" />" &
+            "<CreateSceneryConfigurationEntry RenameFrom=""Addon Scenery"" Title=""Renamed Addon"" Active=""True"" Required=""False"" />" &
+            "<BeginCondition Variable=""Never"" Value=""yes"" />" &
+            "<CreateStartMenuLinkEntry Path=""RalnotecTests\Kept.lnk"" Target=""%TargetPath%\fsx.exe"" />" &
+            "<EndCondition />" &
+            "<CreateStartMenuFolderEntry Name=""RalnotecTests"" />" &
             "<CopyFile FromFileName=""%TargetPath%\missing.exe"" ToFileName=""%TargetPath%\Rollback\missing.exe"" />" &
             "<CreateDirectory DirectoryPath=""%TargetPath%\Never"" />")
+        ' What was there before the install, and what skipped actions never made, stays.
+        Directory.CreateDirectory(Path.Combine(iSim, "Existing"))
+        Directory.CreateDirectory(StartMenu)
+        File.WriteAllText(StartMenu & "\Kept.lnk", "")
+        Dim iPending = Path.Combine(If(Environment.GetEnvironmentVariable("TMPDIR"), "/tmp"), "PendingFileRenameOperations")
+        File.Delete(iPending)
 
         Try
             Using iForm As New MainForm, iCloser As New DialogCloser
@@ -101,10 +114,14 @@ Public Class InstallerProfileTests
                 Assert.Equal("Error!", iCloser.Captions.First())
             End Using
 
-            Assert.Equal({"fsx.exe", "scenery.cfg", "terrain.cfg"}, Directory.GetFileSystemEntries(iSim).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+            Assert.Equal({"Existing", "fsx.exe", "scenery.cfg", "terrain.cfg"}, Directory.GetFileSystemEntries(iSim).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
             Assert.False(File.Exists(Path.Combine(iSim, "uninstall.iss")))
+            Assert.True(File.Exists(StartMenu & "\Kept.lnk"))
+            Assert.False(File.Exists(iPending))
+            Assert.NotNull(SetupHelper.SceneryConfiguration.GetArea("Addon Scenery"))
         Finally
             DeleteProfile("TEST_rollback")
+            If Directory.Exists(StartMenu) Then Directory.Delete(StartMenu, True)
         End Try
     End Sub
 

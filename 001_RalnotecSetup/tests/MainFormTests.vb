@@ -17,6 +17,7 @@ Public Class MainFormTests
         File.WriteAllText(SetupHelper.GetStartupPath & "setup.dat", "")
         WriteProfile("RALNOTEC_wizard", "<CreateDirectory DirectoryPath=""%TargetPath%\x"" />",
                      "RequiresTargetPath=""True"" TargetPathName=""Test Sim"" TargetPathValidationFile=""fsx.exe"" TargetPathRegistryKeys=""HKEY_LOCAL_MACHINE\SOFTWARE\RalnotecTests\Missing"" UninstallPath=""%TargetPath%""")
+        WriteProfile("RALNOTEC_other", "", "RequiresTargetPath=""True"" TargetPathName=""Other Sim"" TargetPathValidationFile=""other.exe"" UninstallPath=""%TargetPath%""")
         WriteProfile("OTHER_hidden", "")
         SetCommandLine()
 
@@ -28,7 +29,7 @@ Public Class MainFormTests
                 Assert.Equal("RALNOTEC", SetupHelper.InstallerKey)
                 Assert.Equal(Application.StartupPath, SetupHelper.Variable("WorkingDirectory"))
                 Assert.Equal(Environment.GetEnvironmentVariable("WINDIR"), SetupHelper.Variable("WindowsDirectory"))
-                Assert.Equal({"Example Scenery", "RALNOTEC_wizard"}, iForm.Step1_SelectVersionField.Items.Cast(Of Object).Select(Function(p) p.ToString()).OrderBy(Function(p) p))
+                Assert.Equal({"Example Scenery", "RALNOTEC_other", "RALNOTEC_wizard"}, iForm.Step1_SelectVersionField.Items.Cast(Of Object).Select(Function(p) p.ToString()).OrderBy(Function(p) p))
                 Assert.NotEmpty(iForm.Step2_InstallationDriveField.Items)
 
                 iForm.NextBtn.PerformClick()
@@ -59,12 +60,21 @@ Public Class MainFormTests
                 Assert.True(iForm.Step2Panel.Visible)
                 Application.DoEvents()
 
+                ' Back in step 1, another product asks for its own folder.
+                iForm.PreviousBtn.PerformClick()
+                iForm.PreviousBtn.PerformClick()
+                iForm.Step1_SelectVersionField.SelectedItem = iForm.Step1_SelectVersionField.Items.Cast(Of Object).First(Function(p) p.ToString() = "RALNOTEC_other")
+                iForm.NextBtn.PerformClick()
+                Assert.True(iForm.StepXPanel.Visible)
+                Assert.Equal("Other Sim Location:", iForm.StepX_TargetPathLabel.Text)
+
                 Assert.Equal({"Error!", "Error!", "Error!", "Error!"}, iCloser.Captions)
                 iForm.Hide()
             End Using
         Finally
             File.Delete(SetupHelper.GetStartupPath & "setup.dat")
             DeleteProfile("RALNOTEC_wizard")
+            DeleteProfile("RALNOTEC_other")
             DeleteProfile("OTHER_hidden")
         End Try
     End Sub

@@ -19,7 +19,7 @@ Public Class clsFacade
         Dim path As String
         path = Application.StartupPath & "\" & pCFGFile
 
-        Dim sr As New IO.StreamReader(path)
+        Using sr As New IO.StreamReader(path)
         Dim sCurrline As String
         Dim sSplitlist
         Dim sSplitList2
@@ -28,6 +28,8 @@ Public Class clsFacade
             sCurrline = sr.ReadLine
             If IsNothing(sCurrline) Then Exit Do
             sSplitlist = sCurrline.Split(";")
+            ' A line without "id;mode", such as a blank one, sets nothing.
+            If UBound(sSplitlist) < 1 Then Continue Do
             If sSplitlist(0).ToString.Contains("-") = False Then
                 ' Column 1 becomes the item text, which is the texture id. Column 3 is the flatten
                 ' mode, so each preset line reads "id;mode".
@@ -44,7 +46,7 @@ Public Class clsFacade
             End If
 
         Loop
-        sr.Close()
+        End Using
 
     End Sub
     Public Sub LoadTextureLayersToListView(ByRef pList As System.Windows.Forms.ListView)

@@ -44,7 +44,8 @@ Public Class frmMain
 
             If strCFGPath = "" Then
                 ' If everything else has failed - let the User find the path for the "terrain.cfg"
-                dlgOpenFile.ShowDialog()
+                ' Without a choice there is nothing to show, so Cancel ends the program.
+                If dlgOpenFile.ShowDialog() <> DialogResult.OK Then End
                 strCFGPath = dlgOpenFile.FileName
                 ' Drops the 7 characters of "fsx.exe", so "C:\FSX\fsx.exe" becomes
                 ' "C:\FSX\terrain.cfg".

@@ -59,6 +59,28 @@ Public Class TerrainConfigurationTests
         Assert.Single(Directory.GetFiles(iFolder, "terrain.cfg.backup_*"))
     End Sub
 
+    ''' <summary>
+    ''' Started from the GUI with no settings.ini and no registry value, it asks for fsx.exe; Cancel
+    ''' ends it without saving a path.
+    ''' </summary>
+    <Fact>
+    Public Sub Window_WithNoKnownPath_EndsWhenTheFileDialogIsCancelled()
+        Dim iFolder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "terraincfg-tests-" & Guid.NewGuid.ToString("N"))).FullName
+        File.Copy(Path.Combine(Application.StartupPath, "terraincfg.exe"), Path.Combine(iFolder, "terraincfg.exe"))
+
+        Dim iStart As New ProcessStartInfo("mono", "terraincfg.exe") With {.UseShellExecute = False, .WorkingDirectory = iFolder}
+        ' An empty registry of its own, whatever SetupPath this machine holds.
+        iStart.EnvironmentVariables("MONO_REGISTRY_PATH") = iFolder
+
+        Using iProcess = Process.Start(iStart),
+              iCancel = Process.Start("xdotool", "search --sync --onlyvisible --name ""^Cancel$"" mousemove --window %1 5 5 click 1")
+            Assert.True(iCancel.WaitForExit(60000))
+            Assert.True(iProcess.WaitForExit(60000))
+        End Using
+
+        Assert.False(File.Exists(Path.Combine(iFolder, "settings.ini")))
+    End Sub
+
     <Fact>
     Public Sub LoadTextureLayers_AddsARowOnlyForABlockWithIdNameAndMode()
         Dim iFile = Path.GetTempFileName()

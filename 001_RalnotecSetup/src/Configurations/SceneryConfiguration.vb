@@ -98,14 +98,14 @@ Namespace Configurations
                 ' because no header starts with a key name. A key line outside any [General] or
                 ' [Area.] section is dropped.
                 If Element.StartsWith("title=") Then
-                    List = line.Split(CChar("="))
+                    List = line.Split(New Char() {CChar("=")}, 2)
 
                     If IsGeneral Then Me.Title = List(1)
                     If IsArea Then CurrentArea.Title = List(1)
                 End If
 
                 If Element.StartsWith("description=") Then
-                    List = line.Split(CChar("="))
+                    List = line.Split(New Char() {CChar("=")}, 2)
 
                     If IsGeneral Then Me.Description = List(1)
                 End If
@@ -117,7 +117,7 @@ Namespace Configurations
                 End If
 
                 If Element.StartsWith("texture_id=") Then
-                    List = line.Split(CChar("="))
+                    List = line.Split(New Char() {CChar("=")}, 2)
 
                     If IsArea Then CurrentArea.TextureId = List(1)
                 End If
@@ -141,13 +141,13 @@ Namespace Configurations
                 End If
 
                 If Element.StartsWith("local=") Then
-                    List = line.Split(CChar("="))
+                    List = line.Split(New Char() {CChar("=")}, 2)
 
                     If IsArea Then CurrentArea.Local = List(1)
                 End If
 
                 If Element.StartsWith("remote=") Then
-                    List = line.Split(CChar("="))
+                    List = line.Split(New Char() {CChar("=")}, 2)
 
                     If IsArea Then CurrentArea.Remote = List(1)
                 End If

@@ -17,6 +17,7 @@ Public Class InstallerProfile
     Private m_TargetPathValidationFile As String = ""
 
     Private m_Actions As New List(Of InstallerAction)
+    Private m_ExecutedActions As New List(Of InstallerAction)
 #End Region
 #Region "Properties"
     Public Property Name As String = ""
@@ -141,6 +142,8 @@ Public Class InstallerProfile
                             ExecuteRollback(pForm, Actions.IndexOf(xApp) - 1)
                             Return False
                         End If
+
+                        m_ExecutedActions.Add(xApp)
                     End If
                 End If
 
@@ -172,14 +175,16 @@ Public Class InstallerProfile
         If (SetupHelper.HadError) Then
             xUninstallErrorLogForm = New ErrorLogForm()
             xUninstallErrorLogForm.ShowDialog()
+            xUninstallErrorLogForm.Dispose()
         End If
 
         Return True
     End Function
 
     ''' <summary>
-    ''' Walks back from pFromIndex to 0, rolling back every action, skipped ones and markers
-    ''' included. A failure at index 3 leaves the bar at 3, and three steps return it to 0.
+    ''' Walks back from pFromIndex to 0, rolling back the actions that were executed; skipped
+    ''' ones and markers only move the bar. A failure at index 3 leaves the bar at 3, and three
+    ''' steps return it to 0.
     ''' </summary>
     Public Sub ExecuteRollback(ByVal pForm As Ui.Forms.MainForm, ByVal pFromIndex As Integer)
         Dim i As Integer = pFromIndex
@@ -187,7 +192,7 @@ Public Class InstallerProfile
         While (i >= 0)
             pForm.Step3_ProgressLabel.Text = "ROLLBACK: " & Actions(i).GetCaption & "..."
             pForm.Step3_BigProgressBar.Value -= 1
-            Actions(i).ExecuteRollback(pForm)
+            If m_ExecutedActions.Contains(Actions(i)) Then Actions(i).ExecuteRollback(pForm)
             i -= 1
         End While
     End Sub

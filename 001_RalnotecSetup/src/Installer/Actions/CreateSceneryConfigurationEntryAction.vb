@@ -210,10 +210,14 @@ Namespace Installer.Actions
         End Function
 
         ''' <summary>
-        ''' Removes by Title whichever branch Execute took.
+        ''' Renames a renamed entry back to RenameFrom, and removes an added one by Title.
         ''' </summary>
         Public Overrides Sub ExecuteRollback(ByVal pForm As MainForm)
-            SetupHelper.SceneryConfiguration.RemoveArea(Me.Title)
+            If (Me.RenameFrom.Length > 0) Then
+                SetupHelper.SceneryConfiguration.RenameArea(Me.Title, Me.RenameFrom)
+            Else
+                SetupHelper.SceneryConfiguration.RemoveArea(Me.Title)
+            End If
         End Sub
 
 #End Region

@@ -17,6 +17,7 @@ Namespace Installer.Actions
 #Region "Properties"
 
         Private m_Name As String = ""
+        Private m_WasCreated As Boolean = False
 
 #Region "Scope"
 
@@ -53,6 +54,7 @@ Namespace Installer.Actions
             ' folder is left alone at uninstall.
             If Not Directory.Exists(targetFolder) Then
                 Directory.CreateDirectory(targetFolder)
+                Me.m_WasCreated = True
 
                 File.AppendAllText(SetupHelper.GetStartupPath() & "install_log.txt", vbNewLine & "Directory '" & targetFolder & "' created!")
 
@@ -71,13 +73,13 @@ Namespace Installer.Actions
         End Function
 
         ''' <summary>
-        ''' Rollback rebuilds the path from Name and keeps no state from Execute. Removal is
-        ''' scheduled for the next reboot.
+        ''' Rollback rebuilds the path from Name and removes only a folder that Execute created.
+        ''' Removal is scheduled for the next reboot.
         ''' </summary>
         Public Overrides Sub ExecuteRollback(ByVal pForm As MainForm)
             Dim targetFolder As String = SetupHelper.GetPath(SetupHelper.ReplaceVariables(Environment.GetFolderPath(Environment.SpecialFolder.Programs))) & Me.Name
 
-            SetupHelper.DeleteDirectoryOnReboot(targetFolder, True)
+            If Me.m_WasCreated Then SetupHelper.DeleteDirectoryOnReboot(targetFolder, True)
         End Sub
 
 #End Region

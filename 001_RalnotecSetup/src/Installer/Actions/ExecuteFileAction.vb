@@ -88,6 +88,7 @@ Namespace Installer.Actions
                 startedProcess = Process.Start(processInfo)
 
                 startedProcess.WaitForExit()
+                startedProcess.Dispose()
 
                 Return True
             Else

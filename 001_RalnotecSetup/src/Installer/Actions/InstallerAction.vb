@@ -200,6 +200,7 @@ Namespace Installer.Actions
 
 				' The dialog result is not read, so Execute returns True once the dialog closes.
 				.ShowDialog()
+				.Dispose()
 
 			End With
 
@@ -332,6 +333,8 @@ Namespace Installer.Actions
 			End Get
 		End Property
 
+		Private Property WasCreated As Boolean = False
+
 		Public Sub New(pXmlElement As XmlElement)
 
 			With pXmlElement
@@ -355,6 +358,8 @@ Namespace Installer.Actions
 
 				IO.Directory.CreateDirectory(iDirectoryPath)
 
+				WasCreated = True
+
 				iDeleteDirectoryAction = New Uninstaller.Actions.DeleteDirectoryAction
 
 				iDeleteDirectoryAction.DirectoryPath = iDirectoryPath
@@ -373,9 +378,10 @@ Namespace Installer.Actions
 
 			iDirectoryPath = Helpers.SetupHelper.ReplaceVariables(DirectoryPath)
 
+			' Only a directory that Execute created is removed.
 			' The delete is not recursive, so a directory that still has content falls back to
 			' removal at reboot and sets the reboot flag.
-			Helpers.SetupHelper.DeleteDirectoryOnReboot(iDirectoryPath)
+			If WasCreated Then Helpers.SetupHelper.DeleteDirectoryOnReboot(iDirectoryPath)
 
 		End Sub
 

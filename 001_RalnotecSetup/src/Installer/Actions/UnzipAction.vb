@@ -52,8 +52,9 @@ Namespace Installer.Actions
         ''' Execute.
         ''' </summary>
         Public Overrides Function Execute(ByVal pForm As MainForm) As Boolean
+            Dim LZipFileInfo As Ionic.Zip.ZipFile = Nothing
             Try
-                Dim LZipFileInfo As Ionic.Zip.ZipFile = New Ionic.Zip.ZipFile(SetupHelper.ReplaceVariables(ZipFileName))
+                LZipFileInfo = New Ionic.Zip.ZipFile(SetupHelper.ReplaceVariables(ZipFileName))
                 Dim LToPath As String = SetupHelper.ReplaceVariables(ToPath)
                 Dim LFileName As String = ""
                 Dim LDirectoryName As String = ""
@@ -104,6 +105,7 @@ Namespace Installer.Actions
                 ' True.
                 SetupHelper.HadError = True
             Finally
+                If LZipFileInfo IsNot Nothing Then LZipFileInfo.Dispose()
                 'Deinstallationsaktionen erstellen:
                 Dim LDeleteDirectoryAction As DeleteDirectoryAction = Nothing
                 ' This runs in Finally, so entries extracted before a failure still get uninstall

@@ -49,6 +49,7 @@ Namespace Installer.Actions
                 ' The dialog result is not checked, so closing the dialog still ends the step with
                 ' True.
                 .ShowDialog()
+                .Dispose()
             End With
 
             'True zurückgeben:

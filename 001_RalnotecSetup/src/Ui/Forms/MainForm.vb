@@ -348,8 +348,11 @@ Public Class MainForm
                             tmpZipFile = New ZipFile(tmpUpdateFileDest)
 
                             With tmpZipFile
-                                .ExtractAll(setupCopyPath)
-                                .Dispose()
+                                Try
+                                    .ExtractAll(setupCopyPath)
+                                Finally
+                                    .Dispose()
+                                End Try
                             End With
 
                             tmpZipFile = Nothing
@@ -395,7 +398,7 @@ Public Class MainForm
             End If
 
             If HasFixedProfile Then
-                Process.Start(setupCopyPath & tmpExecutablePath, My.Application.CommandLineArgs(0))
+                Process.Start(setupCopyPath & tmpExecutablePath, """" & My.Application.CommandLineArgs(0) & """")
                 End
             Else
                 Process.Start(setupCopyPath & tmpExecutablePath)
@@ -491,6 +494,8 @@ Public Class MainForm
                     Exit Sub
                 End If
 
+                'Another product finds and checks its own target path.
+                If InstallerProfile IsNot Step1_SelectVersionField.SelectedItem Then SetupHelper.Variable("TargetPath") = ""
                 InstallerProfile = CType(Step1_SelectVersionField.SelectedItem, InstallerProfile)
 
                 MoveToStepX(False)
