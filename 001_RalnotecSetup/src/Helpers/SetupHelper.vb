@@ -18,8 +18,6 @@ Namespace Helpers
 
 		Private Shared m_UninstallerProfile As New UninstallerProfile
 
-		Private Shared m_Uninstaller As Object
-
 		Private Shared m_UninstallNeedsReboot As Boolean = False
 
 		<System.Runtime.InteropServices.DllImport("kernel32.dll", CharSet:=System.Runtime.InteropServices.CharSet.Unicode, SetLastError:=True)> _
@@ -376,22 +374,13 @@ Namespace Helpers
 
 		Public Shared Function EncryptString(pData As String) As String
 
-			Dim iCounter As Long
-			Dim iMax As Long
-
 			Dim iStringBuilder As New Text.StringBuilder
-
-			iCounter = 0
-
-			iMax = pData.Length
 
 			For Each iChar In pData
 
 				' Each character is shifted up by one code point, so "abc" becomes "bcd".
 				' DecryptString shifts each character back down.
 				iStringBuilder.Append(ChrW(AscW(iChar) + 1))
-
-				iCounter += 1
 
 				Application.DoEvents()
 
