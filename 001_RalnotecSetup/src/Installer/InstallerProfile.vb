@@ -10,12 +10,6 @@ Namespace Installer
 ''' </summary>
 Public Class InstallerProfile
 #Region "Private Members"
-    Private m_Name As String = ""
-
-    Private m_TargetPathRegistryKey As String = ""
-    Private m_TargetPathName As String = ""
-    Private m_TargetPathValidationFile As String = ""
-
     Private m_Actions As New List(Of InstallerAction)
     Private m_ExecutedActions As New List(Of InstallerAction)
 #End Region
@@ -41,7 +35,7 @@ Public Class InstallerProfile
 #Region "Constructor"
     Public Sub New(ByVal pProfileName As String)
         Dim xDoc As New XmlDocument()
-        Dim xPath As XmlElement = Nothing
+        Dim xRoot As XmlElement = Nothing
         Dim xChild As XmlElement = Nothing
         Dim xInnerChild As XmlElement = Nothing
         Dim xSystemChange As Boolean = False
@@ -50,22 +44,22 @@ Public Class InstallerProfile
         xDoc.LoadXml(SetupHelper.DecryptString(File.ReadAllText(SetupHelper.GetStartupPath & "Profiles\" & pProfileName & ".iss")))
         ' The first child must be the root element; a leading XML declaration or comment breaks
         ' the cast.
-        xPath = xDoc.ChildNodes(0)
-        Name = xPath.GetAttribute("Name")
+        xRoot = xDoc.ChildNodes(0)
+        Name = xRoot.GetAttribute("Name")
         ' The attribute must read True or False; a missing one converts from an empty string and
         ' throws.
-        RequiresTargetPath = xPath.GetAttribute("RequiresTargetPath")
+        RequiresTargetPath = xRoot.GetAttribute("RequiresTargetPath")
 
         If (RequiresTargetPath)
-            TargetPathRegistryKeys = xPath.GetAttribute("TargetPathRegistryKeys")
-            TargetPathName = xPath.GetAttribute("TargetPathName")
-            TargetPathValidationFile = xPath.GetAttribute("TargetPathValidationFile")
+            TargetPathRegistryKeys = xRoot.GetAttribute("TargetPathRegistryKeys")
+            TargetPathName = xRoot.GetAttribute("TargetPathName")
+            TargetPathValidationFile = xRoot.GetAttribute("TargetPathValidationFile")
         End If
 
-        UninstallPath = xPath.GetAttribute("UninstallPath")
+        UninstallPath = xRoot.GetAttribute("UninstallPath")
 
         ' Only Actions elements are read; whitespace, comments and other elements are ignored.
-        For Each xNode As XmlNode In xPath.ChildNodes
+        For Each xNode As XmlNode In xRoot.ChildNodes
             If (xNode.NodeType <> XmlNodeType.Element) Then
                 Continue For
             End If
@@ -92,14 +86,13 @@ Public Class InstallerProfile
     End Function
 
     Public Function Execute(ByVal pForm As Ui.Forms.MainForm) As Boolean
-        Dim xUnloadPath As String
-        Dim xApp As InstallerAction
-        Dim xUninstallErrorLogForm As ErrorLogForm
+        Dim xUninstallPath As String
+        Dim xAction As InstallerAction
+        Dim xErrorLogForm As ErrorLogForm
         ' Resolved before any action runs, so variables set by actions do not change it.
-        xUnloadPath = SetupHelper.GetPath(SetupHelper.ReplaceVariables(UninstallPath))
+        xUninstallPath = SetupHelper.GetPath(SetupHelper.ReplaceVariables(UninstallPath))
 
-        Dim xErrMsg As String = ""
-        xUninstallErrorLogForm = Nothing
+        xErrorLogForm = Nothing
 
         With pForm
             .Step3_BigProgressBar.Value = 0
@@ -108,55 +101,55 @@ Public Class InstallerProfile
 
         SetupHelper.UninstallerProfile.ClearActions()
 
-        For Each xApp In Actions
+        For Each xAction In Actions
             Try
                 ' The log uses zero-based indexes and the error text one-based ones: the fifth
                 ' action logs as 004 but reports #5.
-                SetupHelper.LogMessages.Add("*** " & Actions.IndexOf(xApp).ToString("000") & ": " & xApp.GetLogTitle & "***")
+                SetupHelper.LogMessages.Add("*** " & Actions.IndexOf(xAction).ToString("000") & ": " & xAction.GetLogTitle & "***")
 
-                pForm.Step3_ProgressLabel.Text = xApp.GetCaption & "..."
+                pForm.Step3_ProgressLabel.Text = xAction.GetCaption & "..."
                 pForm.Step3_SmallProgressBar.Value = 0
                 Windows.Forms.Application.DoEvents()
 
                 ' Condition markers only set state. A new Begin replaces the open condition
                 ' instead of nesting, and End clears it.
-                If (TypeOf xApp Is BeginConditionAction OrElse TypeOf xApp Is EndConditionAction) Then
-                    If (TypeOf xApp Is BeginConditionAction) Then
+                If (TypeOf xAction Is BeginConditionAction OrElse TypeOf xAction Is EndConditionAction) Then
+                    If (TypeOf xAction Is BeginConditionAction) Then
                         IsConditionActivated = True
-                        ConditionVariable = CType(xApp, BeginConditionAction).VariableName
-                        ConditionValue = CType(xApp, BeginConditionAction).Value
+                        ConditionVariable = CType(xAction, BeginConditionAction).VariableName
+                        ConditionValue = CType(xAction, BeginConditionAction).Value
                     Else
                         IsConditionActivated = False
                     End If
                 Else
                     If (IsConditionActivated = False OrElse (IsConditionActivated AndAlso SetupHelper.Variable("Custom_" & ConditionVariable) = ConditionValue)) Then
                         ' Ends the process at once, with no rollback and no uninstaller.
-                        If (TypeOf xApp Is AbortAction) Then
+                        If (TypeOf xAction Is AbortAction) Then
                             End
                         End If
 
-                        If (Not (xApp.Execute(pForm))) Then
-                            Windows.Forms.MessageBox.Show("An error occured while executing install action #" & (Actions.IndexOf(xApp) + 1).ToString() & "! Installation will be rolled back!", "Error!", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
-                            Windows.Forms.MessageBox.Show(xApp.GetCaption & vbNewLine & "No detailed exception data!")
+                        If (Not (xAction.Execute(pForm))) Then
+                            Windows.Forms.MessageBox.Show("An error occured while executing install action #" & (Actions.IndexOf(xAction) + 1).ToString() & "! Installation will be rolled back!", "Error!", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
+                            Windows.Forms.MessageBox.Show(xAction.GetCaption & vbNewLine & "No detailed exception data!")
                             ' The failed action itself is not rolled back, only those before it.
-                            ExecuteRollback(pForm, Actions.IndexOf(xApp) - 1)
+                            ExecuteRollback(pForm, Actions.IndexOf(xAction) - 1)
                             Return False
                         End If
 
-                        m_ExecutedActions.Add(xApp)
+                        m_ExecutedActions.Add(xAction)
                     End If
                 End If
 
-                SetupHelper.LogMessages.Add("=== " & Actions.IndexOf(xApp).ToString("000") & ": " & xApp.GetLogTitle & "===")
+                SetupHelper.LogMessages.Add("=== " & Actions.IndexOf(xAction).ToString("000") & ": " & xAction.GetLogTitle & "===")
                 ' Skipped and marker actions count too, so a full run leaves the bar at
                 ' Actions.Count.
                 pForm.Step3_BigProgressBar.Value += 1
                 Windows.Forms.Application.DoEvents()
             Catch ex As Exception
-                Windows.Forms.MessageBox.Show("An error occured while executing install action #" & (Actions.IndexOf(xApp) + 1).ToString() & "! Installation will be rolled back!", "Error!", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
-                Windows.Forms.MessageBox.Show(xApp.GetCaption & vbNewLine & ex.GetType.Name & vbNewLine & ex.Message & vbNewLine & ex.StackTrace)
+                Windows.Forms.MessageBox.Show("An error occured while executing install action #" & (Actions.IndexOf(xAction) + 1).ToString() & "! Installation will be rolled back!", "Error!", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
+                Windows.Forms.MessageBox.Show(xAction.GetCaption & vbNewLine & ex.GetType.Name & vbNewLine & ex.Message & vbNewLine & ex.StackTrace)
                 SetupHelper.LastException = ex
-                ExecuteRollback(pForm, Actions.IndexOf(xApp) - 1)
+                ExecuteRollback(pForm, Actions.IndexOf(xAction) - 1)
                 Return False
             End Try
         Next
@@ -165,17 +158,17 @@ Public Class InstallerProfile
             pForm.Step3_ProgressLabel.Text = "Preparing Uninstall..."
             SetupHelper.UninstallerProfile.Name = Name
             ' File names are appended directly, so the path must end with a separator.
-            SetupHelper.UninstallerProfile.SaveAsXml(xUnloadPath & "uninstall.iss")
-            File.Copy(Reflection.Assembly.GetExecutingAssembly.Location, xUnloadPath & "Uninstall.exe", True)
-            File.Copy(SetupHelper.GetStartupPath & "DotNetZip.dll", xUnloadPath & "DotNetZip.dll", True)
-            File.Copy(SetupHelper.GetStartupPath & "Interop.Shell32.dll", xUnloadPath & "Interop.Shell32.dll", True)
-            File.Copy(SetupHelper.GetStartupPath & "Interop.IWshRuntimeLibrary.dll", xUnloadPath & "Interop.IWshRuntimeLibrary.dll", True)
+            SetupHelper.UninstallerProfile.SaveAsXml(xUninstallPath & "uninstall.iss")
+            File.Copy(Reflection.Assembly.GetExecutingAssembly.Location, xUninstallPath & "Uninstall.exe", True)
+            File.Copy(SetupHelper.GetStartupPath & "DotNetZip.dll", xUninstallPath & "DotNetZip.dll", True)
+            File.Copy(SetupHelper.GetStartupPath & "Interop.Shell32.dll", xUninstallPath & "Interop.Shell32.dll", True)
+            File.Copy(SetupHelper.GetStartupPath & "Interop.IWshRuntimeLibrary.dll", xUninstallPath & "Interop.IWshRuntimeLibrary.dll", True)
         End If
 
         If (SetupHelper.HadError) Then
-            xUninstallErrorLogForm = New ErrorLogForm()
-            xUninstallErrorLogForm.ShowDialog()
-            xUninstallErrorLogForm.Dispose()
+            xErrorLogForm = New ErrorLogForm()
+            xErrorLogForm.ShowDialog()
+            xErrorLogForm.Dispose()
         End If
 
         Return True
