@@ -266,11 +266,10 @@ Public Class MainForm
     Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim setupCopyPath As String = SetupHelper.GetPath(Path.GetTempPath) & Guid.NewGuid.ToString & "\"
 
-        Dim tmpUpdateDone As Boolean = False
         Dim tmpUpdateFailed As Boolean = False
         Dim tmpRunNormalSetup As Boolean = True
-        Dim tmpExecutablePath As String = SetupHelper.GetFileName(Assembly.GetExecutingAssembly.Location, True)
-        Dim tmpConfigurationPath As String = tmpExecutablePath.Substring(0, tmpExecutablePath.LastIndexOf("."))
+        Dim tmpExecutableFileName As String = SetupHelper.GetFileName(Assembly.GetExecutingAssembly.Location, True)
+        Dim tmpConfigurationPath As String = tmpExecutableFileName.Substring(0, tmpExecutableFileName.LastIndexOf("."))
 
         SetupHelper.LoadConfiguration(tmpConfigurationPath & ".cfg")
 
@@ -281,7 +280,7 @@ Public Class MainForm
         SetupHelper.Variable("AllUsersProfile") = My.Application.GetEnvironmentVariable("ALLUSERSPROFILE")
         SetupHelper.Variable("CurrentUserMyDocuments") = My.Computer.FileSystem.SpecialDirectories.MyDocuments
         SetupHelper.Variable("WorkingDirectory") = SetupHelper.GetStartupPath.Substring(0, SetupHelper.GetStartupPath.Length - 1)
-        SetupHelper.Variable("StartupDrive") = SetupHelper.GetStartupPath.ToString.Substring(0, 2)
+        SetupHelper.Variable("StartupDrive") = SetupHelper.GetStartupPath.Substring(0, 2)
 
         If Path.GetTempPath.EndsWith("\") Then
             SetupHelper.Variable("TempDirectory") = Path.GetTempPath.Substring(0, Path.GetTempPath.Length - 1)
@@ -355,8 +354,6 @@ Public Class MainForm
                                 End Try
                             End With
 
-                            tmpZipFile = Nothing
-
                             File.Delete(tmpUpdateFileDest)
 
                             tmpRunNormalSetup = False
@@ -365,7 +362,6 @@ Public Class MainForm
                         MessageBox.Show("Update configuration completed, now starting the newest version of setup!", "Update", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Else
                         MessageBox.Show("You already run the latest version of setup!", "Update", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                        tmpUpdateDone = True
                     End If
                 End If
 
@@ -380,14 +376,14 @@ Public Class MainForm
                 File.Copy(SetupHelper.GetStartupPath & "DotNetZip.dll", setupCopyPath & "DotNetZip.dll")
                 File.Copy(SetupHelper.GetStartupPath & "Interop.Shell32.dll", setupCopyPath & "Interop.Shell32.dll")
                 File.Copy(SetupHelper.GetStartupPath & "Interop.IWshRuntimeLibrary.dll", setupCopyPath & "Interop.IWshRuntimeLibrary.dll")
-                File.Copy(SetupHelper.GetStartupPath & tmpExecutablePath, setupCopyPath & tmpExecutablePath)
+                File.Copy(SetupHelper.GetStartupPath & tmpExecutableFileName, setupCopyPath & tmpExecutableFileName)
 
                 For Each tmpProfile In Directory.GetFiles(SetupHelper.GetStartupPath & "Profiles", "*.iss")
                     File.Copy(tmpProfile, setupCopyPath & "Profiles\" & SetupHelper.GetFileName(tmpProfile, True))
                 Next
 
-                For Each tmpProfile In Directory.GetFiles(SetupHelper.GetStartupPath & "Doc")
-                    File.Copy(tmpProfile, setupCopyPath & "Doc\" & SetupHelper.GetFileName(tmpProfile, True))
+                For Each tmpDocument In Directory.GetFiles(SetupHelper.GetStartupPath & "Doc")
+                    File.Copy(tmpDocument, setupCopyPath & "Doc\" & SetupHelper.GetFileName(tmpDocument, True))
                 Next
             End If
 
@@ -398,10 +394,10 @@ Public Class MainForm
             End If
 
             If HasFixedProfile Then
-                Process.Start(setupCopyPath & tmpExecutablePath, """" & My.Application.CommandLineArgs(0) & """")
+                Process.Start(setupCopyPath & tmpExecutableFileName, """" & My.Application.CommandLineArgs(0) & """")
                 End
             Else
-                Process.Start(setupCopyPath & tmpExecutablePath)
+                Process.Start(setupCopyPath & tmpExecutableFileName)
                 End
             End If
         ElseIf ProceedSetup AndAlso Not IsUninstallMode AndAlso UpdateCopyPath.Length > 0 Then
@@ -409,15 +405,15 @@ Public Class MainForm
                 File.Copy(SetupHelper.GetStartupPath & "DotNetZip.dll", UpdateCopyPath & "DotNetZip.dll", True)
                 File.Copy(SetupHelper.GetStartupPath & "Interop.Shell32.dll", UpdateCopyPath & "Interop.Shell32.dll", True)
                 File.Copy(SetupHelper.GetStartupPath & "Interop.IWshRuntimeLibrary.dll", UpdateCopyPath & "Interop.IWshRuntimeLibrary.dll", True)
-                File.Copy(SetupHelper.GetStartupPath & tmpExecutablePath, UpdateCopyPath & tmpExecutablePath, True)
+                File.Copy(SetupHelper.GetStartupPath & tmpExecutableFileName, UpdateCopyPath & tmpExecutableFileName, True)
                 File.Copy(SetupHelper.GetStartupPath & "version.txt", UpdateCopyPath & "version.txt", True)
 
                 For Each tmpProfile In Directory.GetFiles(SetupHelper.GetStartupPath & "Profiles", "*.iss")
                     File.Copy(tmpProfile, UpdateCopyPath & "Profiles\" & SetupHelper.GetFileName(tmpProfile, True), True)
                 Next
 
-                For Each tmpProfile In Directory.GetFiles(SetupHelper.GetStartupPath & "Doc", "*.*")
-                    File.Copy(tmpProfile, UpdateCopyPath & "Doc\" & SetupHelper.GetFileName(tmpProfile, True), True)
+                For Each tmpDocument In Directory.GetFiles(SetupHelper.GetStartupPath & "Doc", "*.*")
+                    File.Copy(tmpDocument, UpdateCopyPath & "Doc\" & SetupHelper.GetFileName(tmpDocument, True), True)
                 Next
             Catch ex As Exception
             End Try
@@ -485,7 +481,6 @@ Public Class MainForm
 
     Private Sub NextBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NextBtn.Click
         Dim strPath As String = ""
-        Dim CDs() As String = Nothing
 
         Select Case CurrentStep
             Case 1
