@@ -65,11 +65,8 @@ Namespace Installer.Actions
             ' TargetVariableName "Sim" is stored as "Custom_Sim".
             Dim variableName As String = "Custom_" & Me.TargetVariableName
             Dim resolvedRootPath As String = SetupHelper.ReplaceVariables(Me.RootDirectoryPath)
-            Dim directoryPath As String = String.Empty
 
             Dim foundFiles() As String = Nothing
-
-            Dim existings As New Dictionary(Of String, DateTime)
 
             Dim currentDirectory As String = String.Empty
 
@@ -89,10 +86,10 @@ Namespace Installer.Actions
 
                 If Not currentDirectory.EndsWith("\") Then currentDirectory &= "\"
 
-                For Each secondName As String In Me.FileNames
+                For Each fileName As String In Me.FileNames
                     ' Example: FileNames "a.exe;b.dll" keeps only folders that hold a.exe and also
                     ' b.dll.
-                    If Not File.Exists(currentDirectory & secondName) Then
+                    If Not File.Exists(currentDirectory & fileName) Then
                         notPasses.Add(candidatePath)
 
                         Exit For
