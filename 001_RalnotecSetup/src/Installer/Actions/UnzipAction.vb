@@ -52,9 +52,9 @@ Namespace Installer.Actions
         ''' Execute.
         ''' </summary>
         Public Overrides Function Execute(ByVal pForm As MainForm) As Boolean
-            Dim LZipFileInfo As Ionic.Zip.ZipFile = Nothing
+            Dim LZipFile As Ionic.Zip.ZipFile = Nothing
             Try
-                LZipFileInfo = New Ionic.Zip.ZipFile(SetupHelper.ReplaceVariables(ZipFileName))
+                LZipFile = New Ionic.Zip.ZipFile(SetupHelper.ReplaceVariables(ZipFileName))
                 Dim LToPath As String = SetupHelper.ReplaceVariables(ToPath)
                 Dim LFileName As String = ""
                 Dim LDirectoryName As String = ""
@@ -65,11 +65,11 @@ Namespace Installer.Actions
                     .Value = 0
                     ' There is one step per entry, directories included, so Value reaches Maximum
                     ' exactly after the last entry.
-                    .Maximum = LZipFileInfo.Entries.Count
+                    .Maximum = LZipFile.Entries.Count
                 End With
 
                 'Alle Dateien entzippen und löschen:
-                For Each LZipEntry As Ionic.Zip.ZipEntry In LZipFileInfo.Entries
+                For Each LZipEntry As Ionic.Zip.ZipEntry In LZipFile.Entries
                     ' Existing files are overwritten without asking. They are then recorded as
                     ' created, so uninstall and rollback delete them too.
                     LZipEntry.Extract(LToPath, ExtractExistingFileAction.OverwriteSilently)
@@ -105,7 +105,7 @@ Namespace Installer.Actions
                 ' True.
                 SetupHelper.HadError = True
             Finally
-                If LZipFileInfo IsNot Nothing Then LZipFileInfo.Dispose()
+                If LZipFile IsNot Nothing Then LZipFile.Dispose()
                 'Deinstallationsaktionen erstellen:
                 Dim LDeleteDirectoryAction As DeleteDirectoryAction = Nothing
                 ' This runs in Finally, so entries extracted before a failure still get uninstall
@@ -140,9 +140,7 @@ Namespace Installer.Actions
         ''' </summary>
         Public Overrides Sub ExecuteRollback(ByVal pForm As MainForm)
             Dim LFileName As String = ""
-            Dim LToPath As String = SetupHelper.ReplaceVariables(ToPath)
             Dim LCurrentFolder As String = ""
-            Dim LIsInUse As Boolean = False
 
             'Datei du nur gerade erstellt hast und schmeiß sie weg.
             For Each LEntry As String In CreatedFiles
