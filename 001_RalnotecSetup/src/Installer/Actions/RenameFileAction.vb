@@ -56,7 +56,7 @@ Namespace Installer.Actions
         ''' Execute.
         ''' </summary>
         Public Overrides Function Execute(ByVal pForm As MainForm) As Boolean
-            Dim LDeleteAction As Ralnotec.Setup.Uninstaller.Actions.RenameFileAction = Nothing
+            Dim LUninstallerRenameAction As Ralnotec.Setup.Uninstaller.Actions.RenameFileAction = Nothing
 
             'Variablen ersetzen:
             Dim LFromFileName As String = SetupHelper.ReplaceVariables(FromFileName)
@@ -87,11 +87,11 @@ Namespace Installer.Actions
             HasRenamed = True
 
             'Deinstallationsaktion einfügen:
-            LDeleteAction = New Ralnotec.Setup.Uninstaller.Actions.RenameFileAction
+            LUninstallerRenameAction = New Ralnotec.Setup.Uninstaller.Actions.RenameFileAction
             ' The uninstall step renames the file back, so From and To are swapped.
-            LDeleteAction.FromFileName = LToFileName
-            LDeleteAction.ToFileName = LFromFileName
-            SetupHelper.UninstallerProfile.AddAction(LDeleteAction)
+            LUninstallerRenameAction.FromFileName = LToFileName
+            LUninstallerRenameAction.ToFileName = LFromFileName
+            SetupHelper.UninstallerProfile.AddAction(LUninstallerRenameAction)
 
             'True zurückgeben:
             Return True

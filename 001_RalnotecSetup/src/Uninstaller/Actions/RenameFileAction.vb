@@ -21,17 +21,17 @@ Public Class RenameFileAction
 
     Public Overrides Function Execute(pForm As Ui.Forms.MainForm) As Boolean
         ' Paths are stored with variables unexpanded and resolved when uninstalling.
-        Dim fromFileName_ As String = SetupHelper.ReplaceVariables(FromFileName)
-        Dim toFileName_ As String = SetupHelper.ReplaceVariables(ToFileName)
+        Dim resolvedFromFileName As String = SetupHelper.ReplaceVariables(FromFileName)
+        Dim resolvedToFileName As String = SetupHelper.ReplaceVariables(ToFileName)
 
         ' A missing source file counts as success.
-        If (System.IO.File.Exists(fromFileName_) = False) Then
+        If (System.IO.File.Exists(resolvedFromFileName) = False) Then
             Return True
         End If
 
         ' Renames immediately, unlike the delete actions that wait for reboot. File.Move throws if
         ' the target file already exists.
-        System.IO.File.Move(fromFileName_, toFileName_)
+        System.IO.File.Move(resolvedFromFileName, resolvedToFileName)
 
         Return True
     End Function
