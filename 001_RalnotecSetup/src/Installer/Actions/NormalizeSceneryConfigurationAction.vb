@@ -19,12 +19,9 @@ Namespace Installer.Actions
         End Sub
 
         Private m_LowestLayerNumber As Integer = 0
-        ''' <summary>
-        ''' Stored as an Integer but exposed as text for the log line. Execute converts it back.
-        ''' </summary>
-        Private ReadOnly Property LowestLayerNumber As String
+        Private ReadOnly Property LowestLayerNumber As Integer
             Get
-                Return CStr(m_LowestLayerNumber)
+                Return m_LowestLayerNumber
             End Get
         End Property
 
@@ -34,7 +31,7 @@ Namespace Installer.Actions
         Public Overrides Function Execute(ByVal pForm As MainForm) As Boolean
             ' Records no uninstall action and has an empty rollback, so the new numbering stays
             ' once applied.
-            SetupHelper.SceneryConfiguration.Normalize(CInt(LowestLayerNumber))
+            SetupHelper.SceneryConfiguration.Normalize(LowestLayerNumber)
 
             'True zurückgeben:
             Return True
