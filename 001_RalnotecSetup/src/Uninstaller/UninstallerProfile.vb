@@ -35,7 +35,7 @@ Namespace Uninstaller
             Dim pXmlDoc As XmlDocument = New XmlDocument()
             Dim pRootElement As XmlElement = Nothing
             Dim pElement As XmlElement = Nothing
-            Dim pElement2 As XmlElement = Nothing
+            Dim pActionElement As XmlElement = Nothing
             Dim FileContent As String
 
             ' With no resolver, external DTDs and entities in the decrypted text are not fetched.
@@ -56,8 +56,8 @@ Namespace Uninstaller
                     Case "Actions"
                         For Each pActionNode As XmlNode In pElement.ChildNodes
                             If pActionNode.NodeType <> XmlNodeType.Element Then Continue For
-                            pElement2 = pActionNode
-                            Actions.Add(Ralnotec.Setup.Uninstaller.Actions.UninstallerAction.FromXmlElement(pElement2))
+                            pActionElement = pActionNode
+                            Actions.Add(Ralnotec.Setup.Uninstaller.Actions.UninstallerAction.FromXmlElement(pActionElement))
                         Next
                 End Select
             Next
