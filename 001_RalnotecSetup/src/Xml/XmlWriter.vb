@@ -11,7 +11,6 @@ Namespace Xml
         ''' needs a public parameterless constructor.
         ''' </summary>
         Private Shared Sub _Write(ByVal _xmlPath As String, ByVal _data As Object)
-            Dim _docXml As New System.Xml.XmlDocument
             Dim _writer As System.IO.TextWriter
 
             Try
@@ -34,7 +33,6 @@ Namespace Xml
         ''' throws.
         ''' </summary>
         Private Shared Function _read(ByVal _xmlPath As String, ByVal _type As Type) As Object
-            Dim _docXml As New System.Xml.XmlDocument
             Dim _reader As System.IO.TextReader
             Dim _data As Object
 
