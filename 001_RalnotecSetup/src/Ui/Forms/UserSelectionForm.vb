@@ -62,7 +62,7 @@ Public Class UserSelectionForm
     End Sub
 
     '-----------------------------------------------------------------------------------------------------------------------------
-    Private Sub AcceptBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkBtn.Click
+    Private Sub OkBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkBtn.Click
         ' Only possible when Values was empty, as the drop-down list cannot be cleared by the
         ' user.
         If (ValueFld.SelectedItem Is Nothing) Then
