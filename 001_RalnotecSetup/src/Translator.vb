@@ -17,12 +17,12 @@ Public Class Translator
     ''' _lang stays English here, so the culture is en-US.
     ''' </summary>
     Public Sub New()
-        _CultureInfo = CultureInfo.CreateSpecificCulture(SetLang.Name)
+        _CultureInfo = CultureInfo.CreateSpecificCulture(LanguageCulture.Name)
     End Sub
 
     Public Sub New(ByVal _language As Languages)
         _lang = _language
-        _CultureInfo = CultureInfo.CreateSpecificCulture(SetLang.Name)
+        _CultureInfo = CultureInfo.CreateSpecificCulture(LanguageCulture.Name)
     End Sub
 
     Public Function GetString(ByVal _key As String) As String
@@ -50,7 +50,7 @@ Public Class Translator
         End Set
     End Property
 
-    Private ReadOnly Property SetLang() As CultureInfo
+    Private ReadOnly Property LanguageCulture() As CultureInfo
         Get
             ' Any value not listed below falls back to en-US.
             Select Case _lang
