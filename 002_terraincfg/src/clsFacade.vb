@@ -55,7 +55,6 @@ Public Class clsFacade
         Dim sFlattenMode As String
         Dim sTexture As String = "!"
         Const R_TEXTURE As String = "[texture."
-        Dim bBlock As Boolean = False
         sTextureName = "!"
         sFlattenMode = "!"
         Dim sr As New IO.StreamReader(Facade.CFGPath)
@@ -69,13 +68,12 @@ Public Class clsFacade
             ' lowercase.
             sCurrline = sCurrline.ToLower
 
-            If Left(sCurrline, 1) = "[" Then bBlock = False : sTextureName = "!" : sFlattenMode = "!" : sTexture = "!"
+            If Left(sCurrline, 1) = "[" Then sTextureName = "!" : sFlattenMode = "!" : sTexture = "!"
             If Left(sCurrline, Len(R_TEXTURE)) = R_TEXTURE Then
                 ' Takes the text between "[texture." and the closing bracket, so the header must
                 ' end with "]". Example: "[texture.12]" has length 12, giving Mid(s, 10, 2) =
                 ' "12".
                 sTexture = Mid(sCurrline, Len(R_TEXTURE) + 1, Len(sCurrline) - 1 - Len(R_TEXTURE))
-                bBlock = True
             End If
             If Left(sCurrline, Len("name=")) = "name=" Then
                 sTextureName = Right(sCurrline, Len(sCurrline) - Len("name="))
@@ -91,7 +89,7 @@ Public Class clsFacade
                 lItem = pList.Items.Add(sTexture)
                 lItem.SubItems.Add(sTextureName)
                 lItem.SubItems.Add(sFlattenMode)
-                bBlock = False : sTextureName = "!" : sFlattenMode = "!" : sTexture = "!"
+                sTextureName = "!" : sFlattenMode = "!" : sTexture = "!"
             End If
         Loop
         sr.Close()
@@ -127,19 +125,15 @@ Public Class clsFacade
         Dim litem As ListViewItem
         Dim sCurrline As String
         Const R_TEXTURE As String = "[texture."
-        Dim bBlock As Boolean = False
         Dim sr As New IO.StreamReader(Facade.CFGPath)
         Do
             sCurrline = sr.ReadLine
             If IsNothing(sCurrline) Then Exit Do
             sCurrline = sCurrline.Trim
 
-            If Left(sCurrline, 1) = "[" Then bBlock = False
-
             If Left(LCase(sCurrline), Len(R_TEXTURE)) = R_TEXTURE Then
                 ' The texture id must be numeric, or the conversion to Integer throws.
                 iWhichTexture = Mid(sCurrline, Len(R_TEXTURE) + 1, Len(sCurrline) - 1 - Len(R_TEXTURE))
-                bBlock = True
             End If
 
             If Left(LCase(sCurrline), Len("flattenmode=")) = "flattenmode=" Then
