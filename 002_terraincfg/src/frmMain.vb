@@ -21,10 +21,10 @@ Public Class frmMain
 
             ' The first argument must be "folder;product". For example, "C:\FSX;fsg.cfg" gives
             ' folder C:\FSX and product fsg.cfg. Without a semicolon, strCmd(1) does not exist.
-            Dim strCmd As Object = My.Application.CommandLineArgs(0).Split(";")
+            Dim strCmd() As String = My.Application.CommandLineArgs(0).Split(";")
             ' The folder comes without a trailing backslash, so one is added here.
-            strCFGPath = strCmd(0).ToString & "\terrain.cfg"
-            strProductName = strCmd(1).ToString
+            strCFGPath = strCmd(0) & "\terrain.cfg"
+            strProductName = strCmd(1)
         Else
             'The Applciation is called from the GUI
             Facade.IsSilent = False
@@ -82,10 +82,9 @@ Public Class frmMain
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
 
         'Save a Backup Copy of the Original Terrain.cfg
-        Dim strCFGPath As String = Facade.CFGPath
         ' The backup is copied before the file is overwritten. Month and day are not zero-padded,
         ' so the Ticks suffix keeps the names distinct.
-        FileSystem.FileCopy(strCFGPath, Facade.CFGPath & ".backup_" & Now.Year.ToString & Now.Month.ToString & Now.Day.ToString & "_" & Now.Ticks.ToString)
+        FileSystem.FileCopy(Facade.CFGPath, Facade.CFGPath & ".backup_" & Now.Year.ToString & Now.Month.ToString & Now.Day.ToString & "_" & Now.Ticks.ToString)
         'Save the Terrainconfiguration to the terrain.cfg
         Facade.SaveTextureLayersFromListView(lvwLayer)
         If Facade.IsSilent = False Then
