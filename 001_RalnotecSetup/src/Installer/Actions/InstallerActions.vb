@@ -294,10 +294,7 @@ Namespace Installer.Actions
 
 		Public Overrides Sub ExecuteRollback(pForm As Ui.Forms.MainForm)
 
-			Dim iFromFileName As String
 			Dim iToFileName As String
-
-			iFromFileName = Helpers.SetupHelper.ReplaceVariables(FromFileName)
 
 			iToFileName = Helpers.SetupHelper.ReplaceVariables(ToFileName)
 
