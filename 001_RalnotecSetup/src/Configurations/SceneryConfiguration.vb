@@ -60,7 +60,7 @@ Namespace Configurations
 
         Public Sub Load(pFilePath As String)
             Dim Lines As String() = File.ReadAllLines(pFilePath)
-            Dim Element As String = ""
+            Dim LoweredLine As String = ""
             Dim List As String() = Nothing
             Dim IsGeneral As Boolean = False
             Dim IsArea As Boolean = False
@@ -76,13 +76,13 @@ Namespace Configurations
             For Each line As String In Lines
                 ' Keys match in any case because only this copy is lowered. Values are read from
                 ' the original line, so their case is kept.
-                Element = line.ToLower().TrimStart()
+                LoweredLine = line.ToLower().TrimStart()
 
-                If Element = "[general]" Then
+                If LoweredLine = "[general]" Then
                     IsGeneral = True
                     IsArea = False
                     CurrentArea = Nothing
-                ElseIf Element.StartsWith("[area.") Then
+                ElseIf LoweredLine.StartsWith("[area.") Then
                     IsGeneral = False
                     IsArea = True
                     CurrentArea = New SceneryConfigurationArea()
@@ -97,56 +97,56 @@ Namespace Configurations
                 ' These checks are separate Ifs, not ElseIf. A header line falls through them
                 ' because no header starts with a key name. A key line outside any [General] or
                 ' [Area.] section is dropped.
-                If Element.StartsWith("title=") Then
+                If LoweredLine.StartsWith("title=") Then
                     List = line.Split(New Char() {CChar("=")}, 2)
 
                     If IsGeneral Then Me.Title = List(1)
                     If IsArea Then CurrentArea.Title = List(1)
                 End If
 
-                If Element.StartsWith("description=") Then
+                If LoweredLine.StartsWith("description=") Then
                     List = line.Split(New Char() {CChar("=")}, 2)
 
                     If IsGeneral Then Me.Description = List(1)
                 End If
 
-                If Element.StartsWith("clean_on_exit=") Then
+                If LoweredLine.StartsWith("clean_on_exit=") Then
                     List = line.Split(CChar("="))
 
                     If IsGeneral Then Me.CleanOnExit = CBool(List(1))
                 End If
 
-                If Element.StartsWith("texture_id=") Then
+                If LoweredLine.StartsWith("texture_id=") Then
                     List = line.Split(New Char() {CChar("=")}, 2)
 
                     If IsArea Then CurrentArea.TextureId = List(1)
                 End If
 
-                If Element.StartsWith("layer=") Then
+                If LoweredLine.StartsWith("layer=") Then
                     List = line.Split(CChar("="))
 
                     If IsArea Then CurrentArea.Layer = CInt(List(1))
                 End If
 
-                If Element.StartsWith("active=") Then
+                If LoweredLine.StartsWith("active=") Then
                     List = line.Split(CChar("="))
 
                     If IsArea Then CurrentArea.IsActive = CBool(List(1))
                 End If
 
-                If Element.StartsWith("required=") Then
+                If LoweredLine.StartsWith("required=") Then
                     List = line.Split(CChar("="))
 
                     If IsArea Then CurrentArea.IsRequired = CBool(List(1))
                 End If
 
-                If Element.StartsWith("local=") Then
+                If LoweredLine.StartsWith("local=") Then
                     List = line.Split(New Char() {CChar("=")}, 2)
 
                     If IsArea Then CurrentArea.Local = List(1)
                 End If
 
-                If Element.StartsWith("remote=") Then
+                If LoweredLine.StartsWith("remote=") Then
                     List = line.Split(New Char() {CChar("=")}, 2)
 
                     If IsArea Then CurrentArea.Remote = List(1)
